@@ -86,6 +86,25 @@ Partial Public Class TabPage
 #End Region
 
 #Region "  Public Methods"
+    Public Sub New()
+        InitializeComponent()
+        ResMan = strings.ResourceManager
+        OpenFile = New ClassOpenFile()
+        ' The index of each entry is the value that the handlers store.
+        cbRepeatMode.Items.AddRange(New Object() {strings.RES_REPEAT, strings.RES_REPEATX, strings.RES_REPEATY, strings.RES_NOREPEAT})
+        cbHoriMode.Items.AddRange(New Object() {strings.RES_LEFT, strings.RES_CENTER, strings.RES_RIGHT})
+        cbVertiMode.Items.AddRange(New Object() {strings.RES_TOP, strings.RES_CENTER, strings.RES_BOTTOM})
+        cbSizeMode.Items.AddRange(New Object() {strings.RES_AUTO, strings.RES_MANUAL, strings.RES_CONTAIN, strings.RES_COVER})
+        cbHoriOffsetMode.Items.AddRange(New Object() {"", "+"})
+        cbVertiOffsetMode.Items.AddRange(New Object() {"", "+"})
+        For Each cb As ComboBox In New ComboBox() {cbHoriOffsetPX, cbVertiOffsetPX, cbSizeWidthPX, cbSizeHeightPX}
+            cb.Items.AddRange(New Object() {"px", "%"})
+        Next
+        For Each code As String In New String() {"nl", "en", "fr", "de", "es", "vi"}
+            ComboWebResLang.Items.Add(New LangItem(Me, code))
+        Next
+    End Sub
+
     Public Sub Reset(ByVal pg As LMHypPageWRP10.CLMPage)
 
         ' While this is False, every change handler returns at once. Filling the controls from pg
@@ -100,10 +119,69 @@ Partial Public Class TabPage
     End Sub
 #End Region
 
-    Private Sub butFNSelUp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butFNSelUp.Click
-        LmBackgroundFile.Text = OpenFile.GetImageFile(Me, LmBackgroundFile.Text, True)
-        ' An empty result leaves the page untouched and records no undo step.
-        If LmBackgroundFile.Text = "" Then Exit Sub
+    ''' <summary>
+    ''' Fills every control from m_objwrp and sets the Enabled and Visible states as the change
+    ''' handlers would. True is index 1 in the Boolean combos.
+    ''' </summary>
+    Private Sub Init()
+        Dim Fixed, HoriOffsetMode, HoriOffsetPX, VertiOffsetMode, VertiOffsetPX, SizeWidthPX, SizeHeightPX As Boolean
+        Dim Repeat, HoriMode, VertiMode, SizeMode, HoriOffsetValue, VertiOffsetValue, SizeWidthValue, SizeHeightValue As Integer
+
+        txtFilename.Text = m_objwrp.FileName
+        TextTitle.Text = m_objwrp.CaptionTitle
+        chkBlockRightClick.Checked = m_objwrp.BlockRightClick
+        For Each li As LangItem In ComboWebResLang.Items
+            If li.m_lang = m_objwrp.WebResLang Then ComboWebResLang.SelectedItem = li
+        Next
+        UcLibBGColor.Couleur = m_objwrp.BGColor
+        UcLibBGColor2.Couleur = m_objwrp.BGColor2
+        cbBodyGradientStyle.SelectedIndex = m_objwrp.GradientStyle
+        UcLibBGColor2.Enabled = (m_objwrp.GradientStyle <> 0)
+        LmBackgroundFile.Text = m_objwrp.BackgroundFile
+        RadioBkFilename.Checked = (m_objwrp.BackgroundFile <> "")
+        RadioColor.Checked = Not RadioBkFilename.Checked
+        PanelGrpBkFile.Enabled = RadioBkFilename.Checked
+        PanelGradient.Enabled = RadioColor.Checked
+
+        m_objwrp.GetBackgroundAdvancedSettings(Repeat, Fixed, HoriMode, VertiMode, SizeMode, HoriOffsetMode, HoriOffsetValue, HoriOffsetPX, VertiOffsetMode, VertiOffsetValue, VertiOffsetPX, SizeWidthValue, SizeWidthPX, SizeHeightValue, SizeHeightPX)
+        cbRepeatMode.SelectedIndex = Repeat
+        cbFixed.Checked = Fixed
+        FixModeMessageLabel.Visible = Fixed
+        cbHoriMode.SelectedIndex = HoriMode
+        cbHoriOffsetMode.SelectedIndex = If(HoriOffsetMode, 1, 0)
+        txHoriOffsetValue.Text = HoriOffsetValue.ToString()
+        cbHoriOffsetPX.SelectedIndex = If(HoriOffsetPX, 1, 0)
+        cbHoriOffsetMode.Enabled = (HoriMode <> 1)
+        txHoriOffsetValue.Enabled = (HoriMode <> 1) And HoriOffsetMode
+        cbHoriOffsetPX.Enabled = txHoriOffsetValue.Enabled
+        cbVertiMode.SelectedIndex = VertiMode
+        cbVertiOffsetMode.SelectedIndex = If(VertiOffsetMode, 1, 0)
+        txVertiOffsetValue.Text = VertiOffsetValue.ToString()
+        cbVertiOffsetPX.SelectedIndex = If(VertiOffsetPX, 1, 0)
+        cbVertiOffsetMode.Enabled = (VertiMode <> 1)
+        txVertiOffsetValue.Enabled = (VertiMode <> 1) And VertiOffsetMode
+        cbVertiOffsetPX.Enabled = txVertiOffsetValue.Enabled
+        cbSizeMode.SelectedIndex = SizeMode
+        txSizeWidthValue.Text = SizeWidthValue.ToString()
+        cbSizeWidthPX.SelectedIndex = If(SizeWidthPX, 1, 0)
+        txSizeHeightValue.Text = SizeHeightValue.ToString()
+        cbSizeHeightPX.SelectedIndex = If(SizeHeightPX, 1, 0)
+        txSizeWidthValue.Enabled = (SizeMode = 1)
+        cbSizeWidthPX.Enabled = (SizeMode = 1)
+        txSizeHeightValue.Enabled = (SizeMode = 1)
+        cbSizeHeightPX.Enabled = (SizeMode = 1)
+        LmFaviconFile.Text = m_objwrp.Favicon
+
+        UpdateMaskColors()
+        m_blnInitDone = True
+    End Sub
+
+    Private Sub butFNSelUp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butFNSelUp.Click, btnSelFromLib.Click
+        ' butFNSelUp chooses from disk, btnSelFromLib from the image library.
+        Dim file As String = OpenFile.GetImageFile(Me, LmBackgroundFile.Text, sender Is butFNSelUp)
+        ' An empty result leaves the path box and the page untouched and records no undo step.
+        If file = "" Then Exit Sub
+        LmBackgroundFile.Text = file
         m_kernel.UndoPropertyMarkBegin(False)
         m_kernel.PushUndoModifyObject(m_objwrp)
         m_objwrp.BackgroundFile = LmBackgroundFile.Text
@@ -222,6 +300,19 @@ Partial Public Class TabPage
             End Select
 
         Next i
+    End Sub
+    ''' <summary>
+    ''' Adds a mask image with the colour of the first mask combo.
+    ''' </summary>
+    Private Sub butMask_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butMask.Click
+        Dim file As String = OpenFile.GetImageFile(Me, "", True)
+        If file = "" Then Exit Sub
+        m_kernel.UndoPropertyMarkBegin(False)
+        m_kernel.PushUndoModifyObject(m_objwrp)
+        m_objwrp.AddMask(file, UcLibColorCombo1.Couleur)
+        UpdateMaskColors()
+        m_kernel.UndoPropertyMarkEnd(False)
+        m_kernel.RegenerateObjects()
     End Sub
     Private Sub UcLibColorComboR1_SettingChanged() Handles UcLibColorCombo1.SettingChanged
         If Not m_blnInitDone Then Exit Sub
