@@ -14,8 +14,8 @@ Namespace LMWebCreatorKernelRes10
         <Browsable(False)> Public Overridable Property Padding_Right As Integer
         <Browsable(False)> Public Overridable Property Padding_Bottom As Integer
         <Browsable(False)> Public Overridable Property IsChildsAlign As String = ""
-        Public Property Width As String = ""
-        Public Property Height As String = ""
+        Public Property Width As Integer
+        Public Property Height As Integer
         Public Property Name As String = ""
         Public Property Clear As String = ""
         Public Property Visible As Boolean = True
