@@ -30,6 +30,7 @@ Public Class NETComClass
 
     Public Function [SetObject](ByRef obj As Object) As Boolean
         SetObjectBase(obj)
+        Return True
     End Function
 
     Public Overrides Sub Init(_kernel As Object, _propertygrid As PropertyGrid)
@@ -151,7 +152,7 @@ Public Class NETComClass
 
     <System.ComponentModel.Browsable(False)> Public Shadows ReadOnly Property [PublishOnInternet]() As Boolean
         Get
-            Return MyBase.Visible
+            Return MyBase.PublishOnInternet
         End Get
     End Property
 

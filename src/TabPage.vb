@@ -750,6 +750,7 @@ Partial Public Class TabPage
         End If
         ' CInt(True) is stored as -1. LoadWindowState reads any non-zero value back as True.
         key.SetValue("Show", CInt(PanelAdvanced.Visible))
+        key.Close()
     End Sub
 
     Public Sub LoadWindowState()
@@ -766,6 +767,7 @@ Partial Public Class TabPage
             If key Is Nothing Then Exit Sub
         End If
         Dim value As Boolean = CBool(key.GetValue("Show", False))
+        key.Close()
         If Not value Then
             ButShowAdvanced.Text = "+"
         Else
@@ -810,6 +812,7 @@ Partial Public Class TabPage
         m_kernel.PushUndoModifyObject(m_objwrp)
         m_objwrp.Favicon = LmFaviconFile.Text
         m_kernel.UndoPropertyMarkEnd(False)
+        m_kernel.RegenerateObjects()
     End Sub
 
 #End Region

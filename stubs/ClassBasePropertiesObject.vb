@@ -19,6 +19,7 @@ Namespace LMWebCreatorKernelRes10
         Public Property Name As String = ""
         Public Property Clear As String = ""
         Public Property Visible As Boolean = True
+        Public Property PublishOnInternet As Boolean = True
         Public Property ToolTip As String = ""
         Public Property RollOver As String = ""
         Public Property Delai_App As String = ""

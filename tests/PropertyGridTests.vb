@@ -24,6 +24,9 @@ Public Class PropertyGridTests
         For Each name In {"Name", "Clear", "Visible", "PublishOnInternet", "Delai_App", "Delai_DisApp", "Effect", "ToolTip", "RollOver"}
             Assert.Null(props(name))
         Next
+        Dim obj As NETComClass = m_grid.SelectedObject
+        CType(obj, LMWebCreatorKernelRes10.ClassBasePropertiesObject).PublishOnInternet = False
+        Assert.False(obj.PublishOnInternet)
     End Sub
 
     <Fact> Public Sub J12_PasswordFieldsFollowIsPasswordAndMetatagsFollowUseProjectMeta()
