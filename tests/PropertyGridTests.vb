@@ -12,7 +12,7 @@ Public Class PropertyGridTests
         Return TypeDescriptor.GetProperties(m_grid.SelectedObject, New Attribute() {BrowsableAttribute.Yes})
     End Function
 
-    <Fact> Public Sub J11_PaddingAndAlignmentEditableSizeReadOnlyElementSettingsHidden()
+    <Fact> Public Sub PaddingAndAlignmentEditableSizeReadOnlyElementSettingsHidden()
         Dim props = Shown()
         For Each name In {"Padding", "Padding_Left", "Padding_Top", "Padding_Right", "Padding_Bottom", "IsChildsAlign"}
             Assert.Equal("CAT_CHILDREN_ALIGNMENT", props(name).Category)
@@ -29,7 +29,7 @@ Public Class PropertyGridTests
         Assert.False(obj.PublishOnInternet)
     End Sub
 
-    <Fact> Public Sub J12_PasswordFieldsFollowIsPasswordAndMetatagsFollowUseProjectMeta()
+    <Fact> Public Sub PasswordFieldsFollowIsPasswordAndMetatagsFollowUseProjectMeta()
         Dim props = Shown()
         Dim locked = Function() {"PageLogin", "PagePassword", "TimeSession", "PasswordPageError"}.Select(Function(n) props(n).IsReadOnly).ToArray()
         Assert.Equal({True, True, True, True}, locked())

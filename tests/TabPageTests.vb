@@ -1,6 +1,6 @@
 Public Class TabPageTests
 
-    <Fact> Public Sub J1_ResetFillsEveryControlFromThePage()
+    <Fact> Public Sub ResetFillsEveryControlFromThePage()
         Using host As New PageHost()
             Dim p = host.Page
             p.FileName = "index.html" : p.CaptionTitle = "Home" : p.BlockRightClick = True : p.WebResLang = "de"
@@ -28,7 +28,7 @@ Public Class TabPageTests
         End Using
     End Sub
 
-    <Fact> Public Sub J2_TitleCommitsOnEnterAndEscapeRestores()
+    <Fact> Public Sub TitleCommitsOnEnterAndEscapeRestores()
         Using host As New PageHost()
             host.Tab.TextTitle.Text = "New title"
             PageHost.Key(host.Tab.TextTitle, Keys.Enter)
@@ -41,7 +41,7 @@ Public Class TabPageTests
         End Using
     End Sub
 
-    <Fact> Public Sub J2_UnchangedTitlePushesNoUndo()
+    <Fact> Public Sub UnchangedTitlePushesNoUndo()
         Using host As New PageHost()
             host.Page.CaptionTitle = "Same"
             host.Tab.Reset(host.Page)
@@ -50,7 +50,7 @@ Public Class TabPageTests
         End Using
     End Sub
 
-    <Fact> Public Sub J3_BlockRightClick()
+    <Fact> Public Sub BlockRightClick()
         Using host As New PageHost()
             host.Tab.chkBlockRightClick.Checked = True
             Assert.True(host.Page.BlockRightClick)
@@ -58,7 +58,7 @@ Public Class TabPageTests
         End Using
     End Sub
 
-    <Fact> Public Sub J4_WebResourcesLanguage()
+    <Fact> Public Sub WebResourcesLanguage()
         Using host As New PageHost()
             For Each li As TabPage.LangItem In host.Tab.ComboWebResLang.Items
                 If li.m_lang = "vi" Then host.Tab.ComboWebResLang.SelectedItem = li
@@ -68,7 +68,7 @@ Public Class TabPageTests
         End Using
     End Sub
 
-    <Fact> Public Sub J5_ColourBackgroundClearsImageAndMasks()
+    <Fact> Public Sub ColourBackgroundClearsImageAndMasks()
         Using host As New PageHost()
             host.Page.BackgroundFile = "back.png"
             host.Page.AddMask("m1.png", "GlobalColor2")
@@ -87,7 +87,7 @@ Public Class TabPageTests
         End Using
     End Sub
 
-    <Fact> Public Sub J6_ImageFromDiskOrLibraryTakesItsOwnSize()
+    <Fact> Public Sub ImageFromDiskOrLibraryTakesItsOwnSize()
         Using host As New PageHost()
             host.Tab.RadioBkFilename.Checked = True
             Assert.True(host.Tab.PanelGrpBkFile.Enabled)
@@ -108,7 +108,7 @@ Public Class TabPageTests
         End Using
     End Sub
 
-    <Fact> Public Sub J7_MasksAreAddedAndRecoloured()
+    <Fact> Public Sub MasksAreAddedAndRecoloured()
         Using host As New PageHost()
             host.Tab.RadioBkFilename.Checked = True
             host.Files.Answer = "m1.png"
@@ -125,7 +125,7 @@ Public Class TabPageTests
         End Using
     End Sub
 
-    <Fact> Public Sub J7_PaletteChangeInOneMaskComboReachesTheOther()
+    <Fact> Public Sub PaletteChangeInOneMaskComboReachesTheOther()
         Using host As New PageHost()
             host.Page.BackgroundFile = "back.png"
             host.Page.AddMask("m1.png", "GlobalColor1")
@@ -144,7 +144,7 @@ Public Class TabPageTests
         End Using
     End Sub
 
-    <Fact> Public Sub J8_AdvancedPlacement()
+    <Fact> Public Sub AdvancedPlacement()
         Using host As New PageHost()
             Dim t = host.Tab
             t.RadioBkFilename.Checked = True
@@ -179,7 +179,7 @@ Public Class TabPageTests
         End Using
     End Sub
 
-    <Fact> Public Sub J8_BadOffsetTextStoresZero()
+    <Fact> Public Sub BadOffsetTextStoresZero()
         Using host As New PageHost()
             host.Page.SetBackgroundAdvancedSettings(0, False, 0, 0, 0, True, 15, False, True, 25, False, 0, False, 0, False)
             host.Tab.Reset(host.Page)
@@ -189,7 +189,7 @@ Public Class TabPageTests
         End Using
     End Sub
 
-    <Fact> Public Sub J8_ZeroWidthOrHeightTakesTheImagesOwn()
+    <Fact> Public Sub ZeroWidthOrHeightTakesTheImagesOwn()
         Using host As New PageHost()
             host.Page.BackgroundFile = PageHost.WriteImage(64, 48)
             host.Page.SetBackgroundAdvancedSettings(0, False, 0, 0, 1, False, 0, False, False, 0, False, 100, False, 100, False)
@@ -202,7 +202,7 @@ Public Class TabPageTests
         End Using
     End Sub
 
-    <Fact> Public Sub J8_CentreDisablesTheOffsetControls()
+    <Fact> Public Sub CentreDisablesTheOffsetControls()
         Using host As New PageHost()
             host.Tab.RadioBkFilename.Checked = True
             host.Tab.cbHoriOffsetMode.SelectedIndex = 1
@@ -213,7 +213,7 @@ Public Class TabPageTests
         End Using
     End Sub
 
-    <Fact> Public Sub J9_AdvancedPanelStateSurvivesIntoANewTab()
+    <Fact> Public Sub AdvancedPanelStateSurvivesIntoANewTab()
         Using host As New PageHost()
             host.Tab.RadioBkFilename.Checked = True
             Dim shown As Boolean = host.Tab.PanelAdvanced.Visible
@@ -230,7 +230,7 @@ Public Class TabPageTests
         End Using
     End Sub
 
-    <Fact> Public Sub J10_FaviconChosenAndRemoved()
+    <Fact> Public Sub FaviconChosenAndRemoved()
         Using host As New PageHost()
             host.Files.Answer = "fav.ico"
             host.Tab.FaviconSelectorButton.PerformClick()
