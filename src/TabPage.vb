@@ -202,9 +202,9 @@ Partial Public Class TabPage
                 m_objwrp.GetBackgroundAdvancedSettings(Repeat, Fixed, HoriMode, VertiMode, SizeMode, HoriOffsetMode, HoriOffsetValue, HoriOffsetPX, VertiOffsetMode, VertiOffsetValue, VertiOffsetPX, SizeWidthValue, SizeWidthPX, SizeHeightValue, SizeHeightPX)
                 ' The size is reset to the new image's own dimensions. For example, a 640x480 file
                 ' gives width 640 and height 480, with both PX flags False.
-                SizeWidthValue = Convert.ToInt32(newbmp.Width)
+                SizeWidthValue = newbmp.Width
                 SizeWidthPX = False
-                SizeHeightValue = Convert.ToInt32(newbmp.Height)
+                SizeHeightValue = newbmp.Height
                 SizeHeightPX = False
 
                 m_objwrp.SetBackgroundAdvancedSettings(Repeat, Fixed, HoriMode, VertiMode, SizeMode, HoriOffsetMode, HoriOffsetValue, HoriOffsetPX, VertiOffsetMode, VertiOffsetValue, VertiOffsetPX, SizeWidthValue, SizeWidthPX, SizeHeightValue, SizeHeightPX)
@@ -314,7 +314,7 @@ Partial Public Class TabPage
         m_kernel.UndoPropertyMarkEnd(False)
         m_kernel.RegenerateObjects()
     End Sub
-    Private Sub UcLibColorComboR1_SettingChanged() Handles UcLibColorCombo1.SettingChanged
+    Private Sub UcLibColorCombo1_SettingChanged() Handles UcLibColorCombo1.SettingChanged
         If Not m_blnInitDone Then Exit Sub
         ' The undo entry is pushed before the count check, so it is recorded even when no mask
         ' exists.
@@ -342,7 +342,7 @@ Partial Public Class TabPage
         UpdateMaskColors()
         m_kernel.RegenerateObjects()
     End Sub
-    Private Sub UcLibColorComboR2_SettingChanged() Handles UcLibColorCombo2.SettingChanged
+    Private Sub UcLibColorCombo2_SettingChanged() Handles UcLibColorCombo2.SettingChanged
         If Not m_blnInitDone Then Exit Sub
         m_kernel.PushUndoModifyObject(m_objwrp)
         Dim nMasks As Integer
@@ -784,8 +784,7 @@ Partial Public Class TabPage
             Exit Sub
         End If
         ' In VB, CInt(True) is -1. SetBackgroundValue maps any non-zero value to True.
-        Dim fixedValue As Integer = CInt(cbFixed.Checked)
-        SetBackgroundValue("Fixed", fixedValue, True)
+        SetBackgroundValue("Fixed", CInt(cbFixed.Checked), True)
         ' The warning label is visible only while fixed mode is on.
         FixModeMessageLabel.Visible = cbFixed.Checked
     End Sub
