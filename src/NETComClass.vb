@@ -16,7 +16,7 @@ Public Class NETComClass
         ' The base name must match the embedded strings resource, the same name the generated
         ' strings class uses. Me.GetType() takes the runtime type's assembly, so a subclass in
         ' another assembly would search there instead.
-        m_ResMan = New Resources.ResourceManager("LMWebCreatorPageRes10.strings", Me.[GetType]().Assembly)
+        m_ResMan = New Resources.ResourceManager("LMWebCreatorPageRes10.strings", Me.GetType().Assembly)
     End Sub
 
 
@@ -28,7 +28,7 @@ Public Class NETComClass
     Public Const EventsId As String = "D4889509-3810-41E3-8F7D-2609F71CE0D6"
 
 
-    Public Function [SetObject](ByRef obj As Object) As Boolean
+    Public Function SetObject(ByRef obj As Object) As Boolean
         SetObjectBase(obj)
         Return True
     End Function
@@ -37,7 +37,7 @@ Public Class NETComClass
         MyBase.Init(_kernel, _propertygrid)
     End Sub
 
-    <System.ComponentModel.Browsable(False)> Public ReadOnly Property [RollOver]() As String
+    <System.ComponentModel.Browsable(False)> Public ReadOnly Property RollOver() As String
         Get
             Return MyBase.RollOver
         End Get
@@ -51,7 +51,7 @@ Public Class NETComClass
     ''' The padding members are overridden only to move them into the children alignment category
     ''' and force them visible in the grid. Reads and writes still go straight to the base.
     ''' </summary>
-    <GlobalizedCategoryAttribute("CAT_CHILDREN_ALIGNMENT"), System.ComponentModel.Browsable(True)> Public Overrides Property [Padding]() As Integer
+    <GlobalizedCategoryAttribute("CAT_CHILDREN_ALIGNMENT"), System.ComponentModel.Browsable(True)> Public Overrides Property Padding() As Integer
         Get
             Return MyBase.Padding
         End Get
@@ -59,7 +59,7 @@ Public Class NETComClass
             MyBase.Padding = value
         End Set
     End Property
-    <GlobalizedCategoryAttribute("CAT_CHILDREN_ALIGNMENT"), System.ComponentModel.Browsable(True)> Public Overrides Property [Padding_Left]() As Integer
+    <GlobalizedCategoryAttribute("CAT_CHILDREN_ALIGNMENT"), System.ComponentModel.Browsable(True)> Public Overrides Property Padding_Left() As Integer
         Get
             Return MyBase.Padding_Left
         End Get
@@ -67,7 +67,7 @@ Public Class NETComClass
             MyBase.Padding_Left = value
         End Set
     End Property
-    <GlobalizedCategoryAttribute("CAT_CHILDREN_ALIGNMENT"), System.ComponentModel.Browsable(True)> Public Overrides Property [Padding_Top]() As Integer
+    <GlobalizedCategoryAttribute("CAT_CHILDREN_ALIGNMENT"), System.ComponentModel.Browsable(True)> Public Overrides Property Padding_Top() As Integer
         Get
             Return MyBase.Padding_Top
         End Get
@@ -75,7 +75,7 @@ Public Class NETComClass
             MyBase.Padding_Top = value
         End Set
     End Property
-    <GlobalizedCategoryAttribute("CAT_CHILDREN_ALIGNMENT"), System.ComponentModel.Browsable(True)> Public Overrides Property [Padding_Right]() As Integer
+    <GlobalizedCategoryAttribute("CAT_CHILDREN_ALIGNMENT"), System.ComponentModel.Browsable(True)> Public Overrides Property Padding_Right() As Integer
         Get
             Return MyBase.Padding_Right
         End Get
@@ -83,7 +83,7 @@ Public Class NETComClass
             MyBase.Padding_Right = value
         End Set
     End Property
-    <GlobalizedCategoryAttribute("CAT_CHILDREN_ALIGNMENT"), System.ComponentModel.Browsable(True)> Public Overrides Property [Padding_Bottom]() As Integer
+    <GlobalizedCategoryAttribute("CAT_CHILDREN_ALIGNMENT"), System.ComponentModel.Browsable(True)> Public Overrides Property Padding_Bottom() As Integer
         Get
             Return MyBase.Padding_Bottom
         End Get
@@ -98,12 +98,12 @@ Public Class NETComClass
     ''' Shadowing with a getter only makes the size show in the grid as read-only text, whatever the
     ''' base allows.
     ''' </summary>
-    <GlobalizedCategoryAttribute("CAT_DIMENSIONS")> Public Shadows ReadOnly Property [Width]() As String
+    <GlobalizedCategoryAttribute("CAT_DIMENSIONS")> Public Shadows ReadOnly Property Width() As String
         Get
             Return MyBase.Width
         End Get
     End Property
-    <GlobalizedCategoryAttribute("CAT_DIMENSIONS")> Public Shadows ReadOnly Property [Height]() As String
+    <GlobalizedCategoryAttribute("CAT_DIMENSIONS")> Public Shadows ReadOnly Property Height() As String
         Get
             Return MyBase.Height
         End Get
@@ -115,7 +115,7 @@ Public Class NETComClass
     ''' Kept browsable under the same category as padding, so alignment and spacing of children are
     ''' edited together.
     ''' </summary>
-    <GlobalizedCategoryAttribute("CAT_CHILDREN_ALIGNMENT"), System.ComponentModel.Browsable(True)> Public Overrides Property [IsChildsAlign]() As String
+    <GlobalizedCategoryAttribute("CAT_CHILDREN_ALIGNMENT"), System.ComponentModel.Browsable(True)> Public Overrides Property IsChildsAlign() As String
         Get
             Return MyBase.IsChildsAlign
         End Get
@@ -132,43 +132,43 @@ Public Class NETComClass
     ''' Browsable(False) hide inherited settings for pages. The base members still exist for code
     ''' that uses the base type.
     ''' </summary>
-    <System.ComponentModel.Browsable(False)> Public Shadows ReadOnly Property [Name]() As String
+    <System.ComponentModel.Browsable(False)> Public Shadows ReadOnly Property Name() As String
         Get
             Return MyBase.Name
         End Get
     End Property
 
-    <System.ComponentModel.Browsable(False)> Public Shadows ReadOnly Property [Clear]() As String
+    <System.ComponentModel.Browsable(False)> Public Shadows ReadOnly Property Clear() As String
         Get
             Return MyBase.Clear
         End Get
     End Property
 
-    <System.ComponentModel.Browsable(False)> Public Shadows ReadOnly Property [Visible]() As Boolean
+    <System.ComponentModel.Browsable(False)> Public Shadows ReadOnly Property Visible() As Boolean
         Get
             Return MyBase.Visible
         End Get
     End Property
 
-    <System.ComponentModel.Browsable(False)> Public Shadows ReadOnly Property [PublishOnInternet]() As Boolean
+    <System.ComponentModel.Browsable(False)> Public Shadows ReadOnly Property PublishOnInternet() As Boolean
         Get
             Return MyBase.PublishOnInternet
         End Get
     End Property
 
-    <System.ComponentModel.Browsable(False)> Public Shadows ReadOnly Property [Delai_App]() As String
+    <System.ComponentModel.Browsable(False)> Public Shadows ReadOnly Property Delai_App() As String
         Get
             Return MyBase.Delai_App
         End Get
     End Property
 
-    <System.ComponentModel.Browsable(False)> Public Shadows ReadOnly Property [Delai_DisApp]() As String
+    <System.ComponentModel.Browsable(False)> Public Shadows ReadOnly Property Delai_DisApp() As String
         Get
             Return MyBase.Delai_DisApp
         End Get
     End Property
 
-    <System.ComponentModel.Browsable(False)> Public Shadows Property [Effect]() As String
+    <System.ComponentModel.Browsable(False)> Public Shadows Property Effect() As String
         Get
             Return MyBase.Effect
         End Get
@@ -178,7 +178,7 @@ Public Class NETComClass
     End Property
     #End Region
 
-    <System.ComponentModel.Browsable(False)> Public ReadOnly Property [ToolTip]() As String
+    <System.ComponentModel.Browsable(False)> Public ReadOnly Property ToolTip() As String
         Get
             Return MyBase.ToolTip
         End Get
